@@ -1,0 +1,199 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class newPageDlg
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Private mainMenu1 As System.Windows.Forms.MainMenu
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.mainMenu1 = New System.Windows.Forms.MainMenu()
+        Me.MenuItemDone = New System.Windows.Forms.MenuItem()
+        Me.MenuItemCancel = New System.Windows.Forms.MenuItem()
+        Me.PageSizeDropdown = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.WidthTextBox = New System.Windows.Forms.TextBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.HeightTextBox = New System.Windows.Forms.TextBox()
+        Me.PortraitCheckBox = New System.Windows.Forms.CheckBox()
+        Me.LandscapeCheckBox = New System.Windows.Forms.CheckBox()
+        Me.LabelUnits1 = New System.Windows.Forms.Label()
+        Me.LabelUnits2 = New System.Windows.Forms.Label()
+        Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
+        Me.NumericUpDown2 = New System.Windows.Forms.NumericUpDown()
+        Me.SuspendLayout()
+        '
+        'mainMenu1
+        '
+        Me.mainMenu1.MenuItems.Add(Me.MenuItemDone)
+        Me.mainMenu1.MenuItems.Add(Me.MenuItemCancel)
+        '
+        'MenuItemDone
+        '
+        Me.MenuItemDone.Text = "Done"
+        '
+        'MenuItemCancel
+        '
+        Me.MenuItemCancel.Text = "Cancel"
+        '
+        'PageSizeDropdown
+        '
+        Me.PageSizeDropdown.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.PageSizeDropdown.Items.Add("Letter")
+        Me.PageSizeDropdown.Items.Add("Legal")
+        Me.PageSizeDropdown.Items.Add("Ledger")
+        Me.PageSizeDropdown.Items.Add("Custom")
+        Me.PageSizeDropdown.Location = New System.Drawing.Point(73, 5)
+        Me.PageSizeDropdown.Name = "PageSizeDropdown"
+        Me.PageSizeDropdown.Size = New System.Drawing.Size(162, 22)
+        Me.PageSizeDropdown.TabIndex = 0
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(3, 5)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(64, 22)
+        Me.Label1.Text = "Page Size:"
+        '
+        'WidthTextBox
+        '
+        Me.WidthTextBox.Location = New System.Drawing.Point(73, 31)
+        Me.WidthTextBox.MaxLength = 5
+        Me.WidthTextBox.Name = "WidthTextBox"
+        Me.WidthTextBox.ReadOnly = True
+        Me.WidthTextBox.Size = New System.Drawing.Size(54, 21)
+        Me.WidthTextBox.TabIndex = 1
+        Me.WidthTextBox.WordWrap = False
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(3, 33)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(44, 22)
+        Me.Label2.Text = "Width:"
+        '
+        'Label3
+        '
+        Me.Label3.Location = New System.Drawing.Point(3, 62)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(44, 22)
+        Me.Label3.Text = "Height:"
+        '
+        'HeightTextBox
+        '
+        Me.HeightTextBox.Location = New System.Drawing.Point(73, 62)
+        Me.HeightTextBox.MaxLength = 5
+        Me.HeightTextBox.Name = "HeightTextBox"
+        Me.HeightTextBox.ReadOnly = True
+        Me.HeightTextBox.Size = New System.Drawing.Size(54, 21)
+        Me.HeightTextBox.TabIndex = 2
+        Me.HeightTextBox.WordWrap = False
+        '
+        'PortraitCheckBox
+        '
+        Me.PortraitCheckBox.Checked = True
+        Me.PortraitCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.PortraitCheckBox.Location = New System.Drawing.Point(3, 87)
+        Me.PortraitCheckBox.Name = "PortraitCheckBox"
+        Me.PortraitCheckBox.Size = New System.Drawing.Size(152, 22)
+        Me.PortraitCheckBox.TabIndex = 3
+        Me.PortraitCheckBox.Text = "Portrait"
+        '
+        'LandscapeCheckBox
+        '
+        Me.LandscapeCheckBox.Location = New System.Drawing.Point(3, 110)
+        Me.LandscapeCheckBox.Name = "LandscapeCheckBox"
+        Me.LandscapeCheckBox.Size = New System.Drawing.Size(152, 21)
+        Me.LandscapeCheckBox.TabIndex = 4
+        Me.LandscapeCheckBox.Text = "Landscape"
+        '
+        'LabelUnits1
+        '
+        Me.LabelUnits1.Location = New System.Drawing.Point(152, 33)
+        Me.LabelUnits1.Name = "LabelUnits1"
+        Me.LabelUnits1.Size = New System.Drawing.Size(39, 22)
+        Me.LabelUnits1.Text = "in."
+        '
+        'LabelUnits2
+        '
+        Me.LabelUnits2.Location = New System.Drawing.Point(151, 64)
+        Me.LabelUnits2.Name = "LabelUnits2"
+        Me.LabelUnits2.Size = New System.Drawing.Size(40, 22)
+        Me.LabelUnits2.Text = "in."
+        '
+        'NumericUpDown1
+        '
+        Me.NumericUpDown1.Enabled = False
+        Me.NumericUpDown1.Location = New System.Drawing.Point(124, 30)
+        Me.NumericUpDown1.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.NumericUpDown1.Name = "NumericUpDown1"
+        Me.NumericUpDown1.Size = New System.Drawing.Size(22, 22)
+        Me.NumericUpDown1.TabIndex = 8
+        Me.NumericUpDown1.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        '
+        'NumericUpDown2
+        '
+        Me.NumericUpDown2.Enabled = False
+        Me.NumericUpDown2.Location = New System.Drawing.Point(124, 61)
+        Me.NumericUpDown2.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.NumericUpDown2.Name = "NumericUpDown2"
+        Me.NumericUpDown2.Size = New System.Drawing.Size(22, 22)
+        Me.NumericUpDown2.TabIndex = 9
+        Me.NumericUpDown2.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        '
+        'newPageDlg
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(238, 264)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.LabelUnits2)
+        Me.Controls.Add(Me.LabelUnits1)
+        Me.Controls.Add(Me.LandscapeCheckBox)
+        Me.Controls.Add(Me.PortraitCheckBox)
+        Me.Controls.Add(Me.HeightTextBox)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.WidthTextBox)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.PageSizeDropdown)
+        Me.Controls.Add(Me.NumericUpDown1)
+        Me.Controls.Add(Me.NumericUpDown2)
+        Me.KeyPreview = True
+        Me.Menu = Me.mainMenu1
+        Me.Name = "newPageDlg"
+        Me.Text = "Add Page"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents MenuItemDone As MenuItem
+    Friend WithEvents MenuItemCancel As MenuItem
+    Friend WithEvents PageSizeDropdown As ComboBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents WidthTextBox As TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents HeightTextBox As TextBox
+    Friend WithEvents PortraitCheckBox As CheckBox
+    Friend WithEvents LandscapeCheckBox As CheckBox
+    Friend WithEvents LabelUnits1 As Label
+    Friend WithEvents LabelUnits2 As Label
+    Friend WithEvents NumericUpDown1 As NumericUpDown
+    Friend WithEvents NumericUpDown2 As NumericUpDown
+End Class
