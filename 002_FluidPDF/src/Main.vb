@@ -225,12 +225,11 @@ Public Class Main
         Try
             If Not SystemUtility.isMemoryAvailable() Then Return
 
-            Dim dlg As New SaveFileDialog
+            Dim dlg As New SaveDlg
             Dim filename As String
-            dlg.Filter = "PDF|*.pdf"
 
             If (dlg.ShowDialog() = DialogResult.OK) Then
-                filename = dlg.FileName
+                filename = System.IO.Path.Combine(dlg.FolderTextBox.Text, dlg.FileTextBox.Text)
 
                 Try
                     ' The file is opened for writing and closed at once to check access before the
@@ -515,7 +514,7 @@ Public Class Main
                     MenuItemBringForward2.Enabled = True
                     MenuItemBackward.Enabled = True
                     MenuItemSendBackward2.Enabled = True
-                Case PDFPage.LayerType.attachment
+                Case PDFPage.LayerType.Attatchment
                     MenuItemProperties.Enabled = False
                     MenuItemProperties2.Enabled = False
 
@@ -563,7 +562,9 @@ Public Class Main
         sRect = New Rectangle(0, 0, minDim, minDim)
         dRect = New Rectangle(0, 0, 75, 75)
         g.DrawImage(m_holdImage, dRect, sRect, GraphicsUnit.Pixel)
-        thumb.Save(fileURL, Imaging.ImageFormat.Jpeg)
+        Using file As System.IO.FileStream = System.IO.File.Create(fileURL)
+            thumb.Save(file, Imaging.ImageFormat.Jpeg)
+        End Using
 
         thumb.Dispose()
         thumb = Nothing
@@ -607,6 +608,8 @@ Public Class Main
         srcImage.SetPixel(0, 0, Color.White)
 
         g = Graphics.FromImage(dataImage)
+        ' Under Mono the stretched pixel fades out towards the edges, so the page is filled first.
+        g.Clear(Color.White)
 
         Dim sRect As New Rectangle(0, 0, 1, 1)
         Dim dRect As New Rectangle(0, 0, PageCanvas.Width, PageCanvas.Height)
@@ -1003,7 +1006,7 @@ Public Class Main
 
                 If attDialog.ShowDialog() = DialogResult.OK Then
 
-                    m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.attachment, dlg.FileName)
+                    m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.Attatchment, dlg.FileName)
                     Dim F As PDFAttachmentLayer = m_currentLayer
                     ' tagIcon is 1-based; the image list holds four icons, so valid values are 1
                     ' to 4.
@@ -1076,7 +1079,7 @@ Public Class Main
             If (dlg.ShowDialog() = DialogResult.OK) Then
                 Dim attDialog As New AttDlg
                 If attDialog.ShowDialog() = DialogResult.OK Then
-                    m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.attachment, dlg.FileName)
+                    m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.Attatchment, dlg.FileName)
                     Dim F As PDFAttachmentLayer = m_currentLayer
                     F.setIcon(attDialog.tagIcon, AttachmentIcons.Images(attDialog.tagIcon - 1))
                     F.setCaption(attDialog.CaptionTextBox.Text)

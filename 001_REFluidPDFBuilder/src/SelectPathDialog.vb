@@ -1,0 +1,68 @@
+''' <summary>
+''' lets the user walk the folders and pick one; ".." goes up a folder, choosing a folder goes
+''' into it
+''' </summary>
+Partial Public Class SelectPathDialog
+    Private Const UP_ITEM As String = ".."
+    Private m_currentDir As String = ""
+    ''' <summary>
+    ''' list only folders, no files
+    ''' </summary>
+    Public FoldersOnly As Boolean = False
+    ''' <summary>
+    ''' the chosen folder, set by Done
+    ''' </summary>
+    Public SelectedPath As String = ""
+
+    Public Sub SetCurrentDir(ByVal path As String)
+        m_currentDir = path
+        PathLabel.Text = path
+        PathList.Items.Clear()
+        If Not IO.Directory.GetParent(path) Is Nothing Then
+            PathList.Items.Add(UP_ITEM)
+        End If
+        For Each folder As String In IO.Directory.GetDirectories(path)
+            PathList.Items.Add(IO.Path.GetFileName(folder))
+        Next
+        If Not FoldersOnly Then
+            For Each file As String In IO.Directory.GetFiles(path)
+                PathList.Items.Add(IO.Path.GetFileName(file))
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' go into the chosen folder, or up for ".."; files are left alone
+    ''' </summary>
+    Private Sub PathList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathList.DoubleClick
+        If PathList.SelectedItem Is Nothing Then Return
+        If PathList.SelectedItem = UP_ITEM Then
+            SetCurrentDir(IO.Directory.GetParent(m_currentDir).FullName)
+        ElseIf IO.Directory.Exists(IO.Path.Combine(m_currentDir, PathList.SelectedItem)) Then
+            SetCurrentDir(IO.Path.Combine(m_currentDir, PathList.SelectedItem))
+        End If
+    End Sub
+
+    Private Sub SelectPathDialog_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        If e.KeyCode = Keys.Enter Then PathList_DoubleClick(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' the selected folder, else the folder being shown
+    ''' </summary>
+    Private Sub MenuItemDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDone.Click
+        SelectedPath = m_currentDir
+        If Not PathList.SelectedItem Is Nothing AndAlso PathList.SelectedItem <> UP_ITEM Then
+            If IO.Directory.Exists(IO.Path.Combine(m_currentDir, PathList.SelectedItem)) Then
+                SelectedPath = IO.Path.Combine(m_currentDir, PathList.SelectedItem)
+            End If
+        End If
+        DialogResult = Windows.Forms.DialogResult.OK
+        Close()
+    End Sub
+
+    Private Sub MenuItemCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemCancel.Click
+        DialogResult = Windows.Forms.DialogResult.Cancel
+        Close()
+    End Sub
+End Class
