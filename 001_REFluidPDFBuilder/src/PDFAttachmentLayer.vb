@@ -52,7 +52,7 @@ Public Class PDFAttachmentLayer
                 ' flipped to screen rows. With canvas height 800, m_Y 20 and j 0, y is 780.
                 ' White pixels count as transparent.
                 Dim pixelColor As System.Drawing.Color = Me.m_scaledImage.GetPixel(i, Me.m_scaledImage.Height - j - 1)
-                If (System.Drawing.Color.White <> pixelColor) Then
+                If (System.Drawing.Color.White.ToArgb <> pixelColor.ToArgb) Then
                     Dim x As Int16 = CShort(Me.m_X + i)
                     Dim y As Int16 = CShort(canvas.Height - Me.m_Y - j)
                     ' Pixels that fall outside the canvas are dropped.
