@@ -135,6 +135,38 @@ Friend Module Ui
         Return m
     End Function
 
+    Function Builder(ByVal m As Main) As REFluidPDFBuilder.PDFBuilder
+        Return Field(m, "m_PDFBuilder")
+    End Function
+
+    Function Page(ByVal m As Main) As REFluidPDFBuilder.PDFPage
+        Return Field(m, "m_currentPage")
+    End Function
+
+    Function Layer(ByVal m As Main) As REFluidPDFBuilder.PDFLayer
+        Return Field(m, "m_currentLayer")
+    End Function
+
+    Function Colours(ByVal image As Bitmap) As HashSet(Of Integer)
+        Dim found As New HashSet(Of Integer)
+        For x As Integer = 0 To image.Width - 1 Step 2
+            For y As Integer = 0 To image.Height - 1 Step 2
+                found.Add(image.GetPixel(x, y).ToArgb())
+            Next
+        Next
+        Return found
+    End Function
+
+    Function Text(ByVal words As String, ByVal colour As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim d As TextDlg = f
+                   d.TextTextBox.Text = words
+                   d.SizeTextBox.Value = 30
+                   d.ColorComboBox.SelectedItem = colour
+                   Press(d, "Done")
+               End Sub
+    End Function
+
     ''' <summary>
     ''' text of the saved PDF, read by poppler
     ''' </summary>
@@ -196,10 +228,10 @@ Friend Class Answers
     End Function
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        If m_answered IsNot Nothing AndAlso Not m_answered.Visible Then m_answered = Nothing
         Dim top As Form = TopModal()
         If top Is Nothing OrElse top Is m_answered Then Return
         m_answered = top
+        AddHandler top.VisibleChanged, AddressOf Hidden
         Dim message As Object = If(top.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(top), "")
         Seen.Add(top.Text & "|" & message.ToString())
         If m_steps.Count = 0 Then
@@ -207,8 +239,19 @@ Friend Class Answers
             top.DialogResult = DialogResult.Cancel
             top.Close()
         Else
-            m_steps.Dequeue()(top)
+            ' Answered from the window loop, not from the tick, so that a dialog the answer opens
+            ' is answered in turn.
+            top.BeginInvoke(m_steps.Dequeue(), top)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' a form shown again, as the Add Page dialog is, is answered again
+    ''' </summary>
+    Private Sub Hidden(ByVal sender As Object, ByVal e As EventArgs)
+        If CType(sender, Form).Visible Then Return
+        RemoveHandler CType(sender, Form).VisibleChanged, AddressOf Hidden
+        If m_answered Is sender Then m_answered = Nothing
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
