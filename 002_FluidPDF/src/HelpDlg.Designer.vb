@@ -40,7 +40,7 @@ Partial Public Class HelpDlg
         Me.HelpTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.HelpTextBox.Name = "HelpTextBox"
         Me.HelpTextBox.Size = New System.Drawing.Size(240, 268)
-        Me.HelpTextBox.TabIndex = 0
+        Me.HelpTextBox.TabStop = False
         '
         'HelpDlg
         '

@@ -299,7 +299,7 @@ Public Class ProgramTests
         Ui.Run(Sub()
                    Using answers As New Answers
                        Dim m As Main = StartMain(answers)
-                       answers.Add(ChooseFile(Picture(200, 100, Color.Red)))
+                       answers.Add(ChooseFile(Picture(200, 100, Color.Blue)))
                        m.MenuItemAddImage.PerformClick()
                        Dim img As PDFLayer = Layer(m)
                        Dim corner As Point = img.getBounds()(0)
@@ -311,8 +311,9 @@ Public Class ProgramTests
                        Mouse(m.PageCanvas, "MouseMove", corner.X + 60, corner.Y - 40)
                        Mouse(m.PageCanvas, "MouseUp", corner.X + 60, corner.Y - 40)
                        Assert.Equal(New Point(corner.X + 40, corner.Y - 30), img.getBounds()(0))
+                       Assert.Contains(Color.Red.ToArgb(), Colours(m.PageCanvas.Image))
                        Dim held As Bitmap = Field(m, "m_holdImage")
-                       Assert.Equal(Color.Red.ToArgb(), held.GetPixel(corner.X + 45, corner.Y - 35).ToArgb())
+                       Assert.Equal(Color.Blue.ToArgb(), held.GetPixel(corner.X + 45, corner.Y - 35).ToArgb())
                        Assert.Equal(Color.White.ToArgb(), held.GetPixel(corner.X + 5, corner.Y - 5).ToArgb())
                    End Using
                End Sub)
@@ -332,9 +333,13 @@ Public Class ProgramTests
                                        d.dpiComboBox.Text = "144"
                                        Press(d, "Done")
                                    End Sub, ChooseFile(Picture(200, 100, Color.Red)), Text("Saved words", "Black"), ChooseFile(note), Attach("memo", 3),
+                                   Pressing("Browse"), Sub(f)
+                                                           CType(f, SelectPathDialog).SetCurrentDir(dir)
+                                                           Press(f, "Done")
+                                                       End Sub,
                                    Sub(f)
                                        Dim d As SaveDlg = f
-                                       d.FolderTextBox.Text = dir
+                                       Assert.Equal(dir, d.FolderTextBox.Text)
                                        d.FileTextBox.Text = "bad:name"
                                        Press(d, "Save")
                                    End Sub, Pressing("OK"), Sub(f)

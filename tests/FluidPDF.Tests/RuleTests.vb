@@ -94,6 +94,13 @@ Public Class RuleTests
                        Press(d, "Done")
                        Assert.Equal(Color.FromName(name), d.TextColor)
                    Next
+                   d.TextTextBox.Text = "abcd"
+                   d.TextTextBox.Select(1, 2)
+                   d.MenuItemCut.PerformClick()
+                   Assert.Equal("ad", d.TextTextBox.Text)
+                   d.TextTextBox.Select(2, 0)
+                   d.MenuItemPaste.PerformClick()
+                   Assert.Equal("adbc", d.TextTextBox.Text)
                    d.SetFont(FontFamily.GenericMonospace)
                    Assert.Equal("Courier", d.FontDropDown.Text)
                End Sub)
