@@ -562,6 +562,7 @@ Public Class Main
         sRect = New Rectangle(0, 0, minDim, minDim)
         dRect = New Rectangle(0, 0, 75, 75)
         g.DrawImage(m_holdImage, dRect, sRect, GraphicsUnit.Pixel)
+        ' Written through a stream, so the file is found again under the same path by File.Delete.
         Using file As System.IO.FileStream = System.IO.File.Create(fileURL)
             thumb.Save(file, Imaging.ImageFormat.Jpeg)
         End Using
