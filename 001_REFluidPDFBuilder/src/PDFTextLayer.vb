@@ -110,18 +110,18 @@ Public Class PDFTextLayer
     ''' render the wrapped text on the invisible colour; the height is that of the wrapped text
     ''' </summary>
     Protected Overloads Overrides Sub LoadScaledImage()
-        Dim font As Font = GetFont()
-        Using measure As Graphics = Graphics.FromImage(New Bitmap(1, 1))
-            Me.m_Height = Math.Max(2, CSng(Math.Ceiling(measure.MeasureString(Me.m_sourceContent, font, CInt(Me.m_Width)).Height)))
+        Using font As Font = GetFont()
+            Using blank As New Bitmap(1, 1), measure As Graphics = Graphics.FromImage(blank)
+                Me.m_Height = Math.Max(2, CSng(Math.Ceiling(measure.MeasureString(Me.m_sourceContent, font, CInt(Me.m_Width)).Height)))
+            End Using
+            Me.m_scaledImage = New Bitmap(CInt(Me.m_Width), CInt(Me.m_Height))
+            Using g As Graphics = Graphics.FromImage(Me.m_scaledImage), brush As New SolidBrush(Me.m_color)
+                g.Clear(Me.m_invisibleColor)
+                ' No smoothing, so every pixel is either the text's colour or the invisible one.
+                g.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
+                g.DrawString(Me.m_sourceContent, font, brush, New RectangleF(0, 0, Me.m_Width, Me.m_Height))
+            End Using
         End Using
-        Me.m_scaledImage = New Bitmap(CInt(Me.m_Width), CInt(Me.m_Height))
-        Using g As Graphics = Graphics.FromImage(Me.m_scaledImage)
-            g.Clear(Me.m_invisibleColor)
-            ' No smoothing, so every pixel is either the text's colour or the invisible one.
-            g.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
-            g.DrawString(Me.m_sourceContent, font, New SolidBrush(Me.m_color), New RectangleF(0, 0, Me.m_Width, Me.m_Height))
-        End Using
-        font.Dispose()
         Me.m_dirty = True
     End Sub
 

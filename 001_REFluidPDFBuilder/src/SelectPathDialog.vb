@@ -32,14 +32,24 @@ Partial Public Class SelectPathDialog
     End Sub
 
     ''' <summary>
+    ''' the full path of the selected folder, or Nothing when "..", a file or nothing is selected
+    ''' </summary>
+    Private Function SelectedFolder() As String
+        If PathList.SelectedItem Is Nothing OrElse PathList.SelectedItem = UP_ITEM Then Return Nothing
+        Dim folder As String = IO.Path.Combine(m_currentDir, PathList.SelectedItem)
+        If IO.Directory.Exists(folder) Then Return folder
+        Return Nothing
+    End Function
+
+    ''' <summary>
     ''' go into the chosen folder, or up for ".."; files are left alone
     ''' </summary>
     Private Sub PathList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathList.DoubleClick
-        If PathList.SelectedItem Is Nothing Then Return
+        Dim folder As String = SelectedFolder()
         If PathList.SelectedItem = UP_ITEM Then
             SetCurrentDir(IO.Directory.GetParent(m_currentDir).FullName)
-        ElseIf IO.Directory.Exists(IO.Path.Combine(m_currentDir, PathList.SelectedItem)) Then
-            SetCurrentDir(IO.Path.Combine(m_currentDir, PathList.SelectedItem))
+        ElseIf folder IsNot Nothing Then
+            SetCurrentDir(folder)
         End If
     End Sub
 
@@ -51,12 +61,7 @@ Partial Public Class SelectPathDialog
     ''' the selected folder, else the folder being shown
     ''' </summary>
     Private Sub MenuItemDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDone.Click
-        SelectedPath = m_currentDir
-        If Not PathList.SelectedItem Is Nothing AndAlso PathList.SelectedItem <> UP_ITEM Then
-            If IO.Directory.Exists(IO.Path.Combine(m_currentDir, PathList.SelectedItem)) Then
-                SelectedPath = IO.Path.Combine(m_currentDir, PathList.SelectedItem)
-            End If
-        End If
+        SelectedPath = If(SelectedFolder(), m_currentDir)
         DialogResult = Windows.Forms.DialogResult.OK
         Close()
     End Sub

@@ -100,11 +100,7 @@ Friend Class PageWriter
     Public Sub AddImage(ByVal file As String, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal rotation As Integer, ByVal dpi As Integer) Implements IPDFPage.AddImage
         Dim pixelWidth As Integer = Math.Max(1, CInt(width * dpi / 72))
         Dim pixelHeight As Integer = Math.Max(1, CInt(height * dpi / 72))
-        Using source As Image = Image.FromFile(file), scaled As New Bitmap(pixelWidth, pixelHeight), data As New MemoryStream
-            Using g As Graphics = Graphics.FromImage(scaled)
-                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                g.DrawImage(source, 0, 0, pixelWidth, pixelHeight)
-            End Using
+        Using source As Image = Image.FromFile(file), scaled As Bitmap = SystemUtility.Stretch(source, pixelWidth, pixelHeight), data As New MemoryStream
             scaled.Save(data, Imaging.ImageFormat.Png)
             data.Position = 0
             Using picture As XImage = XImage.FromStream(data), gfx As XGraphics = OpenGraphics(x, y, rotation)

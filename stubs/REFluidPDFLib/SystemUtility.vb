@@ -16,15 +16,23 @@ Public Class SystemUtility
                 width = CInt(Math.Max(1, img.Width * scale))
                 height = CInt(Math.Max(1, img.Height * scale))
             End If
-            Using scaled As New Bitmap(width, height)
-                Using g As Graphics = Graphics.FromImage(scaled)
-                    g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                    g.DrawImage(img, 0, 0, width, height)
-                End Using
+            Using scaled As Bitmap = Stretch(img, width, height)
                 scaled.Save(destination, Imaging.ImageFormat.Png)
             End Using
         End Using
     End Sub
+
+    ''' <summary>
+    ''' a copy of the picture stretched to width x height pixels
+    ''' </summary>
+    Friend Shared Function Stretch(ByVal img As Image, ByVal width As Integer, ByVal height As Integer) As Bitmap
+        Dim scaled As New Bitmap(width, height)
+        Using g As Graphics = Graphics.FromImage(scaled)
+            g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+            g.DrawImage(img, 0, 0, width, height)
+        End Using
+        Return scaled
+    End Function
 
     Public Function ImageWidth(ByVal file As String) As Integer
         Using img As Image = Image.FromFile(file)

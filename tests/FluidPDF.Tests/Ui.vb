@@ -14,9 +14,7 @@ Friend Module Ui
     ''' runs the body on a fresh STA thread; the config folder (and so FluidPDF.conf) starts empty
     ''' </summary>
     Sub Run(ByVal body As Action)
-        Dim home As String = IO.Path.Combine(Fixtures, Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(home)
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(home, "config"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(TempDir(), "config"))
         Dim failure As ExceptionDispatchInfo = Nothing
         Dim t As New Threading.Thread(Sub()
                                           Try
@@ -182,7 +180,7 @@ End Module
 
 ''' <summary>
 ''' Answers the modal forms as they open, one answer each, in order. A form that opens with no
-''' answer left is cancelled and counted, so a test never hangs on it.
+''' answer left is cancelled and noted in Seen, so a test never hangs on it.
 ''' </summary>
 Friend Class Answers
     Implements IDisposable
@@ -193,7 +191,6 @@ Friend Class Answers
     ''' each answered form: its title, and a message box's text after a bar
     ''' </summary>
     Public ReadOnly Seen As New List(Of String)
-    Public Unexpected As Integer = 0
 
     Public Sub New(ByVal ParamArray steps() As Action(Of Form))
         Add(steps)
@@ -235,7 +232,6 @@ Friend Class Answers
         Dim message As Object = If(top.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(top), "")
         Seen.Add(top.Text & "|" & message.ToString())
         If m_steps.Count = 0 Then
-            Unexpected += 1
             top.DialogResult = DialogResult.Cancel
             top.Close()
         Else
