@@ -55,10 +55,10 @@ Public Class PDFImageLayer
         Me.m_scaledImage = New Bitmap(CInt(Me.m_Width), CInt(Me.m_Height)) 'assuming the bestfit image is < the user/new desired size, do everything here
         Dim g As Graphics = Drawing.Graphics.FromImage(Me.m_scaledImage)
         Dim destRec As Rectangle
-        Dim sourceRect As Rectangle
-        sourceRect = New Rectangle(0, 0, destinationImage.Width, destinationImage.Height)
         destRec = New Rectangle(0, 0, Me.m_scaledImage.Width, Me.m_scaledImage.Height)
-        g.DrawImage(destinationImage, destRec, sourceRect, GraphicsUnit.Pixel)
+        ' Under Mono a source rectangle leaves the picture unscaled along an axis that keeps its
+        ' size, so the whole picture is stretched into destRec.
+        g.DrawImage(destinationImage, destRec)
 
         destinationImage.Dispose()
         destinationImage = Nothing

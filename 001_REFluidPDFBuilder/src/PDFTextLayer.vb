@@ -23,11 +23,15 @@ Public Class PDFTextLayer
     End Sub
 
     ''' <summary>
-    ''' a change drops the rendered text, so the next Draw renders it anew
+    ''' a change drops the rendered text, so the next Draw renders it anew; the height of the
+    ''' wrapped text is measured at once, so getBounds has it before that Draw
     ''' </summary>
     Private Sub Changed()
         Me.m_scaledImage = Nothing
         Me.m_dirty = True
+        Using font As Font = GetFont(), blank As New Bitmap(1, 1), measure As Graphics = Graphics.FromImage(blank)
+            Me.m_Height = Math.Max(2, CSng(Math.Ceiling(measure.MeasureString(Me.m_sourceContent, font, CInt(Me.m_Width)).Height)))
+        End Using
     End Sub
 
     Public Function GetText() As String
@@ -107,13 +111,10 @@ Public Class PDFTextLayer
     End Function
 
     ''' <summary>
-    ''' render the wrapped text on the invisible colour; the height is that of the wrapped text
+    ''' render the wrapped text on the invisible colour, at the height measured by Changed
     ''' </summary>
     Protected Overloads Overrides Sub LoadScaledImage()
         Using font As Font = GetFont()
-            Using blank As New Bitmap(1, 1), measure As Graphics = Graphics.FromImage(blank)
-                Me.m_Height = Math.Max(2, CSng(Math.Ceiling(measure.MeasureString(Me.m_sourceContent, font, CInt(Me.m_Width)).Height)))
-            End Using
             Me.m_scaledImage = New Bitmap(CInt(Me.m_Width), CInt(Me.m_Height))
             Using g As Graphics = Graphics.FromImage(Me.m_scaledImage), brush As New SolidBrush(Me.m_color)
                 g.Clear(Me.m_invisibleColor)
@@ -122,8 +123,27 @@ Public Class PDFTextLayer
                 g.DrawString(Me.m_sourceContent, font, brush, New RectangleF(0, 0, Me.m_Width, Me.m_Height))
             End Using
         End Using
+        ' Mono's libgdiplus ignores that hint and blends the letters' edges into the invisible
+        ' colour, so each pixel is set to whichever of the two colours it is nearer to.
+        For x As Integer = 0 To Me.m_scaledImage.Width - 1
+            For y As Integer = 0 To Me.m_scaledImage.Height - 1
+                Dim pixel As Color = Me.m_scaledImage.GetPixel(x, y)
+                If Distance(pixel, Me.m_color) < Distance(pixel, Me.m_invisibleColor) Then
+                    Me.m_scaledImage.SetPixel(x, y, Me.m_color)
+                ElseIf pixel <> Me.m_invisibleColor Then
+                    Me.m_scaledImage.SetPixel(x, y, Me.m_invisibleColor)
+                End If
+            Next
+        Next
         Me.m_dirty = True
     End Sub
+
+    ''' <summary>
+    ''' the squared distance between two colours' red, green and blue
+    ''' </summary>
+    Private Shared Function Distance(ByVal a As Color, ByVal b As Color) As Integer
+        Return (CInt(a.R) - b.R) ^ 2 + (CInt(a.G) - b.G) ^ 2 + (CInt(a.B) - b.B) ^ 2
+    End Function
 
     Public Overloads Overrides Sub Save(ByRef page As Object)
         MyBase.Save(page)

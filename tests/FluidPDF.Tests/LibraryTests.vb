@@ -149,6 +149,16 @@ Public Class LibraryTests
         text.SetText("one")
         text.Draw()
         Assert.Equal(oneLine, text.m_Height)
+        ' Yellow letters on white keep no dark fringe of the invisible colour.
+        text.SetColor(Color.Yellow)
+        text.SetFont(FontFamily.GenericSansSerif, 40)
+        Graphics.FromImage(canvas).Clear(Color.White)
+        Dim drawn As HashSet(Of Integer) = Colours(text.Draw(canvas))
+        Assert.Contains(Color.Yellow.ToArgb(), drawn)
+        For Each argb As Integer In drawn
+            Dim p As Color = Color.FromArgb(argb)
+            Assert.True(CInt(p.R) + p.G + p.B >= 510, "a pixel darker than the yellow: " & p.ToString())
+        Next
     End Sub
 
     <Fact>

@@ -200,6 +200,9 @@ Public Class RuleTests
                        Mouse(m.PageCanvas, "MouseMove", b(0).X + 5, b(0).Y - 80)
                        Assert.Equal({202.0F, 82.0F}, {img.m_Width, img.m_Height})
                        Mouse(m.PageCanvas, "MouseUp", b(0).X + 5, b(0).Y - 80)
+                       ' The picture fills the stretched layer down to its bottom-right corner.
+                       Dim drawn As Bitmap = Field(m, "m_holdImage")
+                       Assert.Equal(Color.Red.ToArgb(), drawn.GetPixel(b(3).X - 2, b(3).Y - 2).ToArgb())
                        m.MenuItemAddText.PerformClick()
                        Dim words As REFluidPDFBuilder.PDFTextLayer = Layer(m)
                        Mouse(m.PageCanvas, "MouseDown", b(0).X + 3, b(0).Y - 3)
@@ -208,6 +211,13 @@ Public Class RuleTests
                        Mouse(m.PageCanvas, "MouseDown", (b(2).X + b(3).X) \ 2, (b(2).Y + b(3).Y) \ 2)
                        Mouse(m.PageCanvas, "MouseMove", b(0).X + 120, b(0).Y)
                        Assert.Equal(120.0F, words.m_Width)
+                       ' Narrowed until it wraps, the outline keeps the text's height after the redraw.
+                       height = words.m_Height
+                       Mouse(m.PageCanvas, "MouseMove", b(0).X + 40, b(0).Y)
+                       Mouse(m.PageCanvas, "MouseUp", b(0).X + 40, b(0).Y)
+                       b = words.getBounds()
+                       Assert.True(words.m_Height > height, "narrow text wraps onto more lines")
+                       Assert.Equal(CInt(words.m_Height) - 1, b(0).Y - b(1).Y)
                    End Using
                End Sub)
     End Sub
