@@ -45,8 +45,7 @@ Public Class PDFImageLayer
         GC.Collect()
         GC.WaitForPendingFinalizers()
         destinationImage = New Bitmap(tempfile) 'create a full size image first so the screen is updated
-        System.IO.File.Delete(tempfile)
-        'now set the image to the new scale, I dont  need to destroy bitmap or wait for finalier because i dont have a handle to filesystem, I need the handle when i button destinationimage
+        'now set the image to the new scale
         If Me.m_scaledImage Is Nothing = False Then
             Me.m_scaledImage.Dispose()
         End If
@@ -59,9 +58,12 @@ Public Class PDFImageLayer
         ' Under Mono a source rectangle leaves the picture unscaled along an axis that keeps its
         ' size, so the whole picture is stretched into destRec.
         g.DrawImage(destinationImage, destRec)
+        g.Dispose()
 
         destinationImage.Dispose()
         destinationImage = Nothing
+        ' The bitmap holds its file open until it is disposed, so the file is deleted only now.
+        System.IO.File.Delete(tempfile)
         GC.Collect()
         GC.WaitForPendingFinalizers()
         ' Marks the layer so the next Draw repaints with the new image.

@@ -142,10 +142,11 @@ Public Class PDFPage
             End If
 
         End If
-        ' The layer above is marked dirty so it recomposes without the removed layer.
+        ' The layer above takes the removed layer's parent bitmap and is marked dirty, so it
+        ' recomposes without the removed layer.
         If indexOf < Me.m_Layers.Count - 1 Then
             Dim tempLayer As PDFLayer = CType(Me.m_Layers(indexOf + 1), PDFLayer)
-            tempLayer.m_parentLayerBitmap = layer.m_parentLayerBitmap
+            tempLayer.m_parentLayerBitmap = CType(Me.m_Layers(indexOf), PDFLayer).m_parentLayerBitmap
             tempLayer.setDirty()
         End If
         ' Removed only after relinking, since the relinking reads neighbours by index.

@@ -85,6 +85,7 @@ Public MustInherit Class PDFRotatableLayer
             ' sin, i sin + j cos) before the flip to screen rows.
             Dim sin As Double = -Math.Sin(angle)
 
+            Dim pen As New Pen(Color.Empty)
             For i As Int16 = 0 To Me.m_scaledImage.Width - 1
                 For j As Int16 = 0 To Me.m_scaledImage.Height - 1
 
@@ -94,15 +95,20 @@ Public MustInherit Class PDFRotatableLayer
                         Dim x As Int16 = CShort(cos * i + sin * j + Me.m_X)
                         Dim y As Int16 = CShort(canvas.Height - (-sin * i + cos * j) - Me.m_Y)
                         If (((x >= 0) And (y < canvas.Height)) And ((x < canvas.Width) And (y >= 0))) = True Then
-                            g.DrawEllipse(New Pen(pixelColor), x, y, 1, 1)
+                            pen.Color = pixelColor
+                            g.DrawEllipse(pen, x, y, 1, 1)
                         End If
                     End If
 
                 Next
             Next
+            pen.Dispose()
         End If
-        ' Clean from here on, so a later call without a canvas can hand straight to the layer
-        ' above.
+        g.Dispose()
+        ' The bounds are brought up to date before the layer is marked clean, so getBounds
+        ' returns them after the Draw. Clean from here on, so a later call without a canvas
+        ' can hand straight to the layer above.
+        Me.getBounds()
         Me.m_dirty = False
 
         If Me.m_childLayer Is Nothing Then

@@ -131,8 +131,14 @@ Public Class LibraryTests
         Assert.Equal(Color.Red.ToArgb(), result.GetPixel(190, 220).ToArgb())
         Assert.Equal(Color.Black.ToArgb(), result.GetPixel(183, 220).ToArgb())
         Assert.Equal(Color.White.ToArgb(), result.GetPixel(250, 100).ToArgb())
-        img.TranslateLayer(0, 0)
         Assert.Equal({New Point(5, 295), New Point(5, 195), New Point(204, 195), New Point(204, 295)}, img.getBounds())
+        ' With the text removed, the icon above it is drawn again over the image.
+        Dim removed As PDFLayer = text
+        page.RemoveLayer(removed)
+        Assert.Equal(Color.Red.ToArgb(), page.getBottomLayer().Draw().GetPixel(200, 200).ToArgb())
+        img.RotateLayer(90)
+        page.getBottomLayer().Draw(canvas)
+        Assert.Equal({New Point(5, 295), New Point(-95, 295), New Point(-95, 96), New Point(5, 96)}, img.getBounds())
     End Sub
 
     <Fact>
