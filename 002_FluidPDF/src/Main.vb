@@ -121,6 +121,13 @@ Public Class Main
             m_currentPage = Nothing
             m_holdImage = Nothing
             m_dirty = False
+            ' The old document's page thumbnails go with it.
+            If Not m_PageImages Is Nothing Then
+                For Each filename As String In m_PageImages
+                    System.IO.File.Delete(filename)
+                Next
+                m_PageImages.Clear()
+            End If
             setMenuState()
 
             MenuItemSave.Enabled = False
@@ -244,6 +251,7 @@ Public Class Main
                 End Try
 
                 SaveFile(filename)
+                m_Saved = True
             End If
             Me.Show()
         Catch ex As Exception
@@ -277,7 +285,6 @@ Public Class Main
             drawBounds()
         End If
         setMenuState()
-        m_Saved = True
 
         Cursor.Current = Cursors.Default
 
@@ -289,6 +296,8 @@ Public Class Main
 
 
             Dim tempFile As String = System.IO.Path.GetTempFileName
+            ' Only the name is used; the empty file it creates is deleted.
+            System.IO.File.Delete(tempFile)
             ' The extension swap assumes the four-character ".tmp" suffix: "tmp1A.tmp" becomes
             ' "tmp1A.pdf".
             tempFile = tempFile.Substring(0, tempFile.Length - 4) & ".pdf"
@@ -385,7 +394,7 @@ Public Class Main
         End Try
     End Sub
 
-    Private Sub drawBounds()
+    Private Sub drawBounds(Optional ByVal retry As Boolean = True)
         Try
             If m_currentLayer Is Nothing Then Return
             ' The outline and handles are drawn on a clone, so m_holdImage never contains them and
@@ -431,11 +440,13 @@ Public Class Main
                 Canvas.FillEllipse(New SolidBrush(Color.Red), pt.X - 5, pt.Y - 5, 10, 10)
             End If
 
+            Canvas.Dispose()
             PageCanvas.Image = DrawingImage
         Catch ex As Exception
+            ' Memory is freed and the drawing tried once more.
             GC.Collect()
             GC.WaitForPendingFinalizers()
-            drawBounds()
+            If retry Then drawBounds(False)
         End Try
     End Sub
 
@@ -555,13 +566,14 @@ Public Class Main
 
         tempDir = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\Contoso\temp\"
         System.IO.Directory.CreateDirectory(tempDir)
-        fileURL = tempDir & System.IO.Path.GetFileName(System.IO.Path.GetTempFileName)
+        fileURL = tempDir & System.IO.Path.GetRandomFileName
         Dim thumb As New Bitmap(75, 75)
         g = Graphics.FromImage(thumb)
 
         sRect = New Rectangle(0, 0, minDim, minDim)
         dRect = New Rectangle(0, 0, 75, 75)
         g.DrawImage(m_holdImage, dRect, sRect, GraphicsUnit.Pixel)
+        g.Dispose()
         ' Written through a stream, so the file is found again under the same path by File.Delete.
         Using file As System.IO.FileStream = System.IO.File.Create(fileURL)
             thumb.Save(file, Imaging.ImageFormat.Jpeg)
@@ -778,6 +790,7 @@ Public Class Main
     Dim m_state As PDFState
 
     Private Sub PageCanvas_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PageCanvas.MouseDown
+        If m_currentPage Is Nothing Then Return
         m_state.startX = e.X
         m_state.startY = e.Y
 
@@ -922,9 +935,9 @@ Public Class Main
                         rotation = rotation + 180
                     ElseIf x.Equals(0) Then
                         If y < 0 Then
-                            rotation = 270
+                            rotation = 0
                         Else
-                            rotation = 90
+                            rotation = 180
                         End If
                     End If
                     ' The divide and multiply snap the angle to the nearest 5 degrees. The Int16
@@ -973,7 +986,7 @@ Public Class Main
                     ' follows the mouse-down ratio: local x = 300 with ratio 2 gives 300 x 150.
                     I.ScaleLayer(-I.m_Width, -I.m_Height)
 
-                    If ((x - I.m_Width) / m_state.ratio) > ((y - I.m_Height) * m_state.ratio) Then
+                    If ((x - I.m_Width) / m_state.ratio) > (y - I.m_Height) Then
                         I.ScaleLayer(x, (x / m_state.ratio))
                     Else
                         I.ScaleLayer((y * m_state.ratio), y)

@@ -13,8 +13,8 @@ Partial Public Class OptionsDlg
 
     Private Sub MenuItemDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDone.Click
         m_options.encryptionKey = Me.EncryptKeyTextBox.Text
-        m_options.initialImageWidth = Me.ImageWidthTextBox.Text
-        m_options.imageDpi = Me.dpiComboBox.Text
+        m_options.initialImageWidth = Val(Me.ImageWidthTextBox.Text)
+        m_options.imageDpi = Val(Me.dpiComboBox.Text)
         m_options.useMetricUnits = Me.MetricCheckBox.Checked
         If m_options.initialImageWidth > 200 Then m_options.initialImageWidth = 200
         If m_options.initialImageWidth < 1 Then m_options.initialImageWidth = 1
@@ -39,7 +39,7 @@ Partial Public Class OptionsDlg
     Private Sub OptionsDlg_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode() = Windows.Forms.Keys.Left AndAlso ImageWidthTextBox.Focused Then
             Dim newVal As Short
-            newVal = ImageWidthTextBox.Text
+            newVal = Val(ImageWidthTextBox.Text)
             If newVal > 5 Then
                 newVal = newVal - 5
                 ImageWidthTextBox.Text = newVal
@@ -47,7 +47,7 @@ Partial Public Class OptionsDlg
         End If
         If e.KeyCode() = Windows.Forms.Keys.Right AndAlso ImageWidthTextBox.Focused Then
             Dim newVal As Short
-            newVal = ImageWidthTextBox.Text
+            newVal = Val(ImageWidthTextBox.Text)
             If newVal < 200 Then
                 newVal = newVal + 5
                 ImageWidthTextBox.Text = newVal

@@ -4,7 +4,7 @@ Public Class SaveDlg
         FileTextBox.SelectAll()
     End Sub
 
-    Private Sub FileTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileTextBox.TextChanged
+    Private Sub FileTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileTextBox.TextChanged, FolderTextBox.TextChanged
         If FileTextBox.Text.Length > 0 And FolderTextBox.Text.Length > 0 Then
             MenuItemSave.Enabled = True
         Else
@@ -17,7 +17,7 @@ Public Class SaveDlg
         ' a rejected name reappears already changed.
         FileTextBox.Text = FileTextBox.Text.Trim
         ' Compared case-insensitively: "a.PDF" stays as is, "a.txt" becomes "a.txt.pdf".
-        If (System.IO.Path.GetExtension(FileTextBox.Text)).ToLower <> ".pdf" Then
+        If Not FileTextBox.Text.ToLower.EndsWith(".pdf") Then
             FileTextBox.Text = FileTextBox.Text & ".pdf"
         End If
         ' Runs after the extension is added and rejects both slashes, so this box must hold a bare

@@ -35,7 +35,7 @@ Public Class TextDlg
         TextString = TextTextBox.Text
         ' Text is converted to Short here. The clamps below repeat the control's designer Minimum
         ' of 2 and Maximum of 150, so change both places together.
-        TextFontSize = SizeTextBox.Text
+        TextFontSize = Val(SizeTextBox.Text)
         Bold = BoldCheckBox.Checked
         Italic = ItalicCheckBox.Checked
         If TextFontSize > 150 Then TextFontSize = 150

@@ -151,16 +151,11 @@ Public Class newPageDlg
 
     Private Sub MenuItemDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDone.Click
 
-        ' The boxes hold millimetres in metric mode, so they are converted to inches first.
         PageWidth = WidthTextBox.Text
         PageHeight = HeightTextBox.Text
 
-        If m_useMetricUnits = True Then
-            PageWidth = PageWidth * MMtoIN
-            PageHeight = PageHeight * MMtoIN
-        End If
-
-        ' Clamps to the spinner range divided by m_textConv. In inches that is 0.5 to 50.
+        ' Clamps to the spinner range divided by m_textConv, in the boxes' units: 0.5 to 50 in,
+        ' or 1 to 1200 mm.
         If PageWidth < Convert.ToSingle(NumericUpDown1.Minimum) / m_textConv Then
             PageWidth = Convert.ToSingle(NumericUpDown1.Minimum) / m_textConv
         End If
@@ -175,6 +170,12 @@ Public Class newPageDlg
 
         If PageHeight > Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv Then
             PageHeight = Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv
+        End If
+
+        ' The boxes hold millimetres in metric mode, so they are converted to inches.
+        If m_useMetricUnits = True Then
+            PageWidth = PageWidth * MMtoIN
+            PageHeight = PageHeight * MMtoIN
         End If
 
         DialogResult = Windows.Forms.DialogResult.OK

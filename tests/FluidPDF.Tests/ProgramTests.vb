@@ -129,6 +129,8 @@ Public Class ProgramTests
                        Assert.Null(m.PageCanvas.Image)
                        Assert.False(m.MenuItemSave.Enabled)
                        Assert.False(IO.File.Exists(thumb))
+                       Mouse(m.PageCanvas, "MouseDown", 10, 10)
+                       Assert.Null(Layer(m))
                    End Using
                End Sub)
     End Sub
@@ -152,6 +154,13 @@ Public Class ProgramTests
                        Assert.Same(Builder(m).GetPage(0), Page(m))
                        Assert.Same(words, Layer(m))
                        Assert.Contains(Color.Green.ToArgb(), Colours(m.PageCanvas.Image))
+                       ' A new document starts with no thumbnails, and the old ones are deleted.
+                       Dim thumbs As ArrayList = Field(m, "m_PageImages")
+                       Dim old As String = thumbs(1)
+                       answers.Add(Pressing("No"), Pressing("OK"), Pressing("OK"), Pressing("Done"))
+                       m.MenuItemNewPDF.PerformClick()
+                       Assert.Equal(0, thumbs.Count)
+                       Assert.False(IO.File.Exists(old))
                    End Using
                End Sub)
     End Sub
@@ -458,7 +467,10 @@ Public Class ProgramTests
                        files.AddRange(CType(Field(m, "m_SentFiles"), ArrayList).Cast(Of String))
                        Assert.Equal(2, files.Count)
                        Assert.True(files.All(Function(f) IO.File.Exists(f)))
+                       ' Sending does not save the document.
+                       answers.Add(Pressing("No"))
                        m.MenuItemExit.PerformClick()
+                       Assert.StartsWith("Unsaved Document|", answers.Seen.Last())
                        Assert.False(files.Any(Function(f) IO.File.Exists(f)))
                        Assert.True(m.IsDisposed)
                    End Using

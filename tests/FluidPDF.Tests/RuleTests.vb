@@ -42,6 +42,10 @@ Public Class RuleTests
                    Press(d, "Done")
                    Assert.Equal(210 / 25.4, d.PageWidth, 3)
                    Assert.Equal(297 / 25.4, d.PageHeight, 3)
+                   d.PageSizeDropdown.SelectedItem = "Custom"
+                   d.WidthTextBox.Text = "10"
+                   Press(d, "Done")
+                   Assert.Equal(10 / 25.4, d.PageWidth, 3)
                End Sub)
     End Sub
 
@@ -71,6 +75,9 @@ Public Class RuleTests
                    Key(o, Keys.Left)
                    Key(o, Keys.Left)
                    Assert.Equal("70", o.ImageWidthTextBox.Text)
+                   All(o.ImageWidthTextBox).OfType(Of TextBox).Single().Text = ""
+                   Key(o, Keys.Right)
+                   Assert.Equal("5", o.ImageWidthTextBox.Text)
                End Sub)
     End Sub
 
@@ -103,6 +110,12 @@ Public Class RuleTests
                    Assert.Equal("adbc", d.TextTextBox.Text)
                    d.SetFont(FontFamily.GenericMonospace)
                    Assert.Equal("Courier", d.FontDropDown.Text)
+                   ' An emptied size box is clamped too.
+                   d = New TextDlg
+                   d.TextTextBox.Text = "x"
+                   All(d.SizeTextBox).OfType(Of TextBox).Single().Text = ""
+                   Press(d, "Done")
+                   Assert.Equal(2S, d.TextFontSize)
                End Sub)
     End Sub
 
@@ -124,6 +137,13 @@ Public Class RuleTests
                    Dim saved As New Options
                    saved.Load()
                    Assert.Equal(300S, saved.imageDpi)
+                   ' An emptied width box and a dpi that is no number are clamped.
+                   d = New OptionsDlg
+                   d.SetOptions(op)
+                   All(d.ImageWidthTextBox).OfType(Of TextBox).Single().Text = ""
+                   d.dpiComboBox.Text = "abc"
+                   Press(d, "Done")
+                   Assert.Equal({1S, 72S}, {op.initialImageWidth, op.imageDpi})
                End Sub)
     End Sub
 
