@@ -22,13 +22,13 @@ Partial Class Main
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Main))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.MenuItemInsert = New System.Windows.Forms.MenuItem
         Me.MenuItemAddImage = New System.Windows.Forms.MenuItem
         Me.MenuItemAddText = New System.Windows.Forms.MenuItem
         Me.MenuItemAddVoiceNote = New System.Windows.Forms.MenuItem
         Me.MenuItemAddFileAtt = New System.Windows.Forms.MenuItem
         Me.MenuItemAction = New System.Windows.Forms.MenuItem
-        Me.MenuItemAdd = New System.Windows.Forms.MenuItem
+        Me.MenuItemFile = New System.Windows.Forms.MenuItem
         Me.MenuItemNewPDF = New System.Windows.Forms.MenuItem
         Me.MenuItem7 = New System.Windows.Forms.MenuItem
         Me.MenuItemSave = New System.Windows.Forms.MenuItem
@@ -41,7 +41,7 @@ Partial Class Main
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
         Me.MenuItemForward = New System.Windows.Forms.MenuItem
         Me.MenuItemBackward = New System.Windows.Forms.MenuItem
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.MenuItemPage = New System.Windows.Forms.MenuItem
         Me.MenuItemAddPage = New System.Windows.Forms.MenuItem
         Me.MenuItemPageDelete = New System.Windows.Forms.MenuItem
         Me.MenuItemChangePage = New System.Windows.Forms.MenuItem
@@ -62,16 +62,16 @@ Partial Class Main
         '
         'mainMenu1
         '
-        Me.mainMenu1.MenuItems.Add(Me.MenuItem2)
+        Me.mainMenu1.MenuItems.Add(Me.MenuItemInsert)
         Me.mainMenu1.MenuItems.Add(Me.MenuItemAction)
         '
-        'MenuItem2
+        'MenuItemInsert
         '
-        Me.MenuItem2.MenuItems.Add(Me.MenuItemAddImage)
-        Me.MenuItem2.MenuItems.Add(Me.MenuItemAddText)
-        Me.MenuItem2.MenuItems.Add(Me.MenuItemAddVoiceNote)
-        Me.MenuItem2.MenuItems.Add(Me.MenuItemAddFileAtt)
-        Me.MenuItem2.Text = "Insert"
+        Me.MenuItemInsert.MenuItems.Add(Me.MenuItemAddImage)
+        Me.MenuItemInsert.MenuItems.Add(Me.MenuItemAddText)
+        Me.MenuItemInsert.MenuItems.Add(Me.MenuItemAddVoiceNote)
+        Me.MenuItemInsert.MenuItems.Add(Me.MenuItemAddFileAtt)
+        Me.MenuItemInsert.Text = "Insert"
         '
         'MenuItemAddImage
         '
@@ -95,24 +95,24 @@ Partial Class Main
         '
         'MenuItemAction
         '
-        Me.MenuItemAction.MenuItems.Add(Me.MenuItemAdd)
+        Me.MenuItemAction.MenuItems.Add(Me.MenuItemFile)
         Me.MenuItemAction.MenuItems.Add(Me.MenuItemEdit)
-        Me.MenuItemAction.MenuItems.Add(Me.MenuItem1)
+        Me.MenuItemAction.MenuItems.Add(Me.MenuItemPage)
         Me.MenuItemAction.MenuItems.Add(Me.MenuItem3)
         Me.MenuItemAction.MenuItems.Add(Me.MenuItemHelp)
         Me.MenuItemAction.MenuItems.Add(Me.MenuItemAbout)
         Me.MenuItemAction.MenuItems.Add(Me.MenuItemExit)
         Me.MenuItemAction.Text = "Menu"
         '
-        'MenuItemAdd
+        'MenuItemFile
         '
-        Me.MenuItemAdd.MenuItems.Add(Me.MenuItemNewPDF)
-        Me.MenuItemAdd.MenuItems.Add(Me.MenuItem7)
-        Me.MenuItemAdd.MenuItems.Add(Me.MenuItemSave)
-        Me.MenuItemAdd.MenuItems.Add(Me.MenuItemSend)
-        Me.MenuItemAdd.MenuItems.Add(Me.MenuItem6)
-        Me.MenuItemAdd.MenuItems.Add(Me.MenuItemOptions)
-        Me.MenuItemAdd.Text = "File"
+        Me.MenuItemFile.MenuItems.Add(Me.MenuItemNewPDF)
+        Me.MenuItemFile.MenuItems.Add(Me.MenuItem7)
+        Me.MenuItemFile.MenuItems.Add(Me.MenuItemSave)
+        Me.MenuItemFile.MenuItems.Add(Me.MenuItemSend)
+        Me.MenuItemFile.MenuItems.Add(Me.MenuItem6)
+        Me.MenuItemFile.MenuItems.Add(Me.MenuItemOptions)
+        Me.MenuItemFile.Text = "File"
         '
         'MenuItemNewPDF
         '
@@ -173,12 +173,12 @@ Partial Class Main
         Me.MenuItemBackward.Enabled = False
         Me.MenuItemBackward.Text = "Send Backward"
         '
-        'MenuItem1
+        'MenuItemPage
         '
-        Me.MenuItem1.MenuItems.Add(Me.MenuItemAddPage)
-        Me.MenuItem1.MenuItems.Add(Me.MenuItemPageDelete)
-        Me.MenuItem1.MenuItems.Add(Me.MenuItemChangePage)
-        Me.MenuItem1.Text = "Page"
+        Me.MenuItemPage.MenuItems.Add(Me.MenuItemAddPage)
+        Me.MenuItemPage.MenuItems.Add(Me.MenuItemPageDelete)
+        Me.MenuItemPage.MenuItems.Add(Me.MenuItemChangePage)
+        Me.MenuItemPage.Text = "Page"
         '
         'MenuItemAddPage
         '
@@ -274,7 +274,7 @@ Partial Class Main
 
     End Sub
     Friend WithEvents MenuItemAction As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItemAdd As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemFile As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemEdit As System.Windows.Forms.MenuItem
     Friend WithEvents PageCanvas As System.Windows.Forms.PictureBox
     Friend WithEvents AttachmentIcons As System.Windows.Forms.ImageList
@@ -288,7 +288,7 @@ Partial Class Main
     Friend WithEvents MenuItemForward As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemBackward As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemDelete As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemPage As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemPageDelete As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemChangePage As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemAbout As System.Windows.Forms.MenuItem
@@ -297,7 +297,7 @@ Partial Class Main
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemHelp As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemInsert As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemAddImage As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemAddText As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemAddVoiceNote As System.Windows.Forms.MenuItem

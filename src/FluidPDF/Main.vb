@@ -103,15 +103,15 @@ Public Class Main
                 ' At 10 the File, Edit, Page and Insert menus are disabled and the count stops
                 ' increasing; only registration through About can move past this.
                 If m_options.trialDocs = 10 Then
-                    MenuItemAdd.Enabled = False
+                    MenuItemFile.Enabled = False
                     MenuItemEdit.Enabled = False
-                    MenuItem1.Enabled = False
-                    MenuItem2.Enabled = False
+                    MenuItemPage.Enabled = False
+                    MenuItemInsert.Enabled = False
                 Else
-                    MenuItemAdd.Enabled = True
+                    MenuItemFile.Enabled = True
                     MenuItemEdit.Enabled = True
-                    MenuItem1.Enabled = True
-                    MenuItem2.Enabled = True
+                    MenuItemPage.Enabled = True
+                    MenuItemInsert.Enabled = True
                     m_options.trialDocs += 1
                     m_options.Save()
                 End If

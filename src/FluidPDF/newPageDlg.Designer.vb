@@ -31,10 +31,10 @@ Partial Class newPageDlg
         Me.HeightTextBox = New System.Windows.Forms.TextBox()
         Me.PortraitCheckBox = New System.Windows.Forms.CheckBox()
         Me.LandscapeCheckBox = New System.Windows.Forms.CheckBox()
-        Me.LabelUnits1 = New System.Windows.Forms.Label()
-        Me.LabelUnits2 = New System.Windows.Forms.Label()
-        Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
-        Me.NumericUpDown2 = New System.Windows.Forms.NumericUpDown()
+        Me.WidthUnitsLabel = New System.Windows.Forms.Label()
+        Me.HeightUnitsLabel = New System.Windows.Forms.Label()
+        Me.WidthUpDown = New System.Windows.Forms.NumericUpDown()
+        Me.HeightUpDown = New System.Windows.Forms.NumericUpDown()
         Me.SuspendLayout()
         '
         'mainMenu1
@@ -122,39 +122,39 @@ Partial Class newPageDlg
         Me.LandscapeCheckBox.TabIndex = 4
         Me.LandscapeCheckBox.Text = "Landscape"
         '
-        'LabelUnits1
+        'WidthUnitsLabel
         '
-        Me.LabelUnits1.Location = New System.Drawing.Point(152, 33)
-        Me.LabelUnits1.Name = "LabelUnits1"
-        Me.LabelUnits1.Size = New System.Drawing.Size(39, 22)
-        Me.LabelUnits1.Text = "in."
+        Me.WidthUnitsLabel.Location = New System.Drawing.Point(152, 33)
+        Me.WidthUnitsLabel.Name = "WidthUnitsLabel"
+        Me.WidthUnitsLabel.Size = New System.Drawing.Size(39, 22)
+        Me.WidthUnitsLabel.Text = "in."
         '
-        'LabelUnits2
+        'HeightUnitsLabel
         '
-        Me.LabelUnits2.Location = New System.Drawing.Point(151, 64)
-        Me.LabelUnits2.Name = "LabelUnits2"
-        Me.LabelUnits2.Size = New System.Drawing.Size(40, 22)
-        Me.LabelUnits2.Text = "in."
+        Me.HeightUnitsLabel.Location = New System.Drawing.Point(151, 64)
+        Me.HeightUnitsLabel.Name = "HeightUnitsLabel"
+        Me.HeightUnitsLabel.Size = New System.Drawing.Size(40, 22)
+        Me.HeightUnitsLabel.Text = "in."
         '
-        'NumericUpDown1
+        'WidthUpDown
         '
-        Me.NumericUpDown1.Enabled = False
-        Me.NumericUpDown1.Location = New System.Drawing.Point(124, 30)
-        Me.NumericUpDown1.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
-        Me.NumericUpDown1.Name = "NumericUpDown1"
-        Me.NumericUpDown1.Size = New System.Drawing.Size(22, 22)
-        Me.NumericUpDown1.TabIndex = 8
-        Me.NumericUpDown1.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.WidthUpDown.Enabled = False
+        Me.WidthUpDown.Location = New System.Drawing.Point(124, 30)
+        Me.WidthUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.WidthUpDown.Name = "WidthUpDown"
+        Me.WidthUpDown.Size = New System.Drawing.Size(22, 22)
+        Me.WidthUpDown.TabIndex = 8
+        Me.WidthUpDown.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
-        'NumericUpDown2
+        'HeightUpDown
         '
-        Me.NumericUpDown2.Enabled = False
-        Me.NumericUpDown2.Location = New System.Drawing.Point(124, 61)
-        Me.NumericUpDown2.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
-        Me.NumericUpDown2.Name = "NumericUpDown2"
-        Me.NumericUpDown2.Size = New System.Drawing.Size(22, 22)
-        Me.NumericUpDown2.TabIndex = 9
-        Me.NumericUpDown2.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.HeightUpDown.Enabled = False
+        Me.HeightUpDown.Location = New System.Drawing.Point(124, 61)
+        Me.HeightUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.HeightUpDown.Name = "HeightUpDown"
+        Me.HeightUpDown.Size = New System.Drawing.Size(22, 22)
+        Me.HeightUpDown.TabIndex = 9
+        Me.HeightUpDown.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
         'newPageDlg
         '
@@ -163,8 +163,8 @@ Partial Class newPageDlg
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(238, 264)
         Me.ControlBox = False
-        Me.Controls.Add(Me.LabelUnits2)
-        Me.Controls.Add(Me.LabelUnits1)
+        Me.Controls.Add(Me.HeightUnitsLabel)
+        Me.Controls.Add(Me.WidthUnitsLabel)
         Me.Controls.Add(Me.LandscapeCheckBox)
         Me.Controls.Add(Me.PortraitCheckBox)
         Me.Controls.Add(Me.HeightTextBox)
@@ -173,8 +173,8 @@ Partial Class newPageDlg
         Me.Controls.Add(Me.WidthTextBox)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.PageSizeDropdown)
-        Me.Controls.Add(Me.NumericUpDown1)
-        Me.Controls.Add(Me.NumericUpDown2)
+        Me.Controls.Add(Me.WidthUpDown)
+        Me.Controls.Add(Me.HeightUpDown)
         Me.KeyPreview = True
         Me.Menu = Me.mainMenu1
         Me.Name = "newPageDlg"
@@ -192,8 +192,8 @@ Partial Class newPageDlg
     Friend WithEvents HeightTextBox As TextBox
     Friend WithEvents PortraitCheckBox As CheckBox
     Friend WithEvents LandscapeCheckBox As CheckBox
-    Friend WithEvents LabelUnits1 As Label
-    Friend WithEvents LabelUnits2 As Label
-    Friend WithEvents NumericUpDown1 As NumericUpDown
-    Friend WithEvents NumericUpDown2 As NumericUpDown
+    Friend WithEvents WidthUnitsLabel As Label
+    Friend WithEvents HeightUnitsLabel As Label
+    Friend WithEvents WidthUpDown As NumericUpDown
+    Friend WithEvents HeightUpDown As NumericUpDown
 End Class

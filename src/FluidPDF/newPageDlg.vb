@@ -41,16 +41,16 @@ Public Class newPageDlg
             PageSizeDropdown.Items.Add("A2")
             PageSizeDropdown.Items.Add("A3")
             PageSizeDropdown.Items.Add("A4")
-            LabelUnits1.Text = "mm"
-            LabelUnits2.Text = "mm"
+            WidthUnitsLabel.Text = "mm"
+            HeightUnitsLabel.Text = "mm"
             ' Ranges and m_textConv must be set before SelectedIndex. Selecting fires UpdateForm,
             ' which assigns spinner values, and a value outside Minimum..Maximum throws.
-            NumericUpDown1.Minimum = 1
-            NumericUpDown1.Maximum = 12 * 100
-            NumericUpDown1.Increment = 1
-            NumericUpDown2.Minimum = 1
-            NumericUpDown2.Maximum = 12 * 100
-            NumericUpDown2.Increment = 1
+            WidthUpDown.Minimum = 1
+            WidthUpDown.Maximum = 12 * 100
+            WidthUpDown.Increment = 1
+            HeightUpDown.Minimum = 1
+            HeightUpDown.Maximum = 12 * 100
+            HeightUpDown.Increment = 1
             m_textConv = 1
             ' Index 2 selects A4 and fills the boxes through the selection handler.
             PageSizeDropdown.SelectedIndex = 2
@@ -58,15 +58,15 @@ Public Class newPageDlg
             PageSizeDropdown.Items.Add("Letter")
             PageSizeDropdown.Items.Add("Legal")
             PageSizeDropdown.Items.Add("Ledger")
-            LabelUnits1.Text = "in"
-            LabelUnits2.Text = "in"
-            NumericUpDown1.Minimum = 1
+            WidthUnitsLabel.Text = "in"
+            HeightUnitsLabel.Text = "in"
+            WidthUpDown.Minimum = 1
             ' 100 half-inch steps gives a 50 in limit.
-            NumericUpDown1.Maximum = 1200 / 12
-            NumericUpDown1.Increment = 1
-            NumericUpDown2.Minimum = 1
-            NumericUpDown2.Maximum = 1200 / 12
-            NumericUpDown2.Increment = 1
+            WidthUpDown.Maximum = 1200 / 12
+            WidthUpDown.Increment = 1
+            HeightUpDown.Minimum = 1
+            HeightUpDown.Maximum = 1200 / 12
+            HeightUpDown.Increment = 1
             m_textConv = 2
             PageSizeDropdown.SelectedIndex = 0
         End If
@@ -114,13 +114,13 @@ Public Class newPageDlg
                 ' Setting a spinner raises ValueChanged, which rewrites the matching box as value
                 ' / m_textConv. If the value is unchanged no event fires, so the box assignments
                 ' above are still needed.
-                NumericUpDown1.Value = CDbl(mHeight) * m_textConv
-                NumericUpDown2.Value = CDbl(mWidth) * m_textConv
+                WidthUpDown.Value = CDbl(mHeight) * m_textConv
+                HeightUpDown.Value = CDbl(mWidth) * m_textConv
             Else
                 HeightTextBox.Text = mHeight
                 WidthTextBox.Text = mWidth
-                NumericUpDown1.Value = CDbl(mWidth) * m_textConv
-                NumericUpDown2.Value = CDbl(mHeight) * m_textConv
+                WidthUpDown.Value = CDbl(mWidth) * m_textConv
+                HeightUpDown.Value = CDbl(mHeight) * m_textConv
             End If
         End If
 
@@ -135,16 +135,16 @@ Public Class newPageDlg
         PortraitCheckBox.Visible = False
         WidthTextBox.TabStop = True
         HeightTextBox.TabStop = True
-        NumericUpDown1.Enabled = True
-        NumericUpDown2.Enabled = True
+        WidthUpDown.Enabled = True
+        HeightUpDown.Enabled = True
         Call UpdateForm()
         If Me.PageSizeDropdown.Text <> "Custom" Then
             LandscapeCheckBox.Visible = True
             PortraitCheckBox.Visible = True
             WidthTextBox.TabStop = False
             HeightTextBox.TabStop = False
-            NumericUpDown1.Enabled = False
-            NumericUpDown2.Enabled = False
+            WidthUpDown.Enabled = False
+            HeightUpDown.Enabled = False
         End If
         Me.Refresh()
     End Sub
@@ -156,20 +156,20 @@ Public Class newPageDlg
 
         ' Clamps to the spinner range divided by m_textConv, in the boxes' units: 0.5 to 50 in,
         ' or 1 to 1200 mm.
-        If PageWidth < Convert.ToSingle(NumericUpDown1.Minimum) / m_textConv Then
-            PageWidth = Convert.ToSingle(NumericUpDown1.Minimum) / m_textConv
+        If PageWidth < Convert.ToSingle(WidthUpDown.Minimum) / m_textConv Then
+            PageWidth = Convert.ToSingle(WidthUpDown.Minimum) / m_textConv
         End If
 
-        If PageWidth > Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv Then
-            PageWidth = Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv
+        If PageWidth > Convert.ToSingle(WidthUpDown.Maximum) / m_textConv Then
+            PageWidth = Convert.ToSingle(WidthUpDown.Maximum) / m_textConv
         End If
 
-        If PageHeight < Convert.ToSingle(NumericUpDown2.Minimum) / m_textConv Then
-            PageHeight = Convert.ToSingle(NumericUpDown2.Minimum) / m_textConv
+        If PageHeight < Convert.ToSingle(HeightUpDown.Minimum) / m_textConv Then
+            PageHeight = Convert.ToSingle(HeightUpDown.Minimum) / m_textConv
         End If
 
-        If PageHeight > Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv Then
-            PageHeight = Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv
+        If PageHeight > Convert.ToSingle(HeightUpDown.Maximum) / m_textConv Then
+            PageHeight = Convert.ToSingle(HeightUpDown.Maximum) / m_textConv
         End If
 
         ' The boxes hold millimetres in metric mode, so they are converted to inches.
@@ -232,8 +232,8 @@ Public Class newPageDlg
         WidthTextBox.Text = ForceNumericString(WidthTextBox.Text)
         If WidthTextBox.Text.Length > 0 Then
             Dim dTmp As Double = WidthTextBox.Text
-            If dTmp > Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv Then
-                WidthTextBox.Text = Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv
+            If dTmp > Convert.ToSingle(WidthUpDown.Maximum) / m_textConv Then
+                WidthTextBox.Text = Convert.ToSingle(WidthUpDown.Maximum) / m_textConv
             End If
             WidthTextBox.SelectionStart = WidthTextBox.Text.Length
             Dim width As Double = WidthTextBox.Text
@@ -260,8 +260,8 @@ Public Class newPageDlg
         HeightTextBox.Text = ForceNumericString(HeightTextBox.Text)
         If HeightTextBox.Text.Length > 0 Then
             Dim dTmp As Double = HeightTextBox.Text
-            If dTmp > Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv Then
-                HeightTextBox.Text = Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv
+            If dTmp > Convert.ToSingle(HeightUpDown.Maximum) / m_textConv Then
+                HeightTextBox.Text = Convert.ToSingle(HeightUpDown.Maximum) / m_textConv
             End If
             HeightTextBox.SelectionStart = HeightTextBox.Text.Length
             Dim height As Double = HeightTextBox.Text
@@ -287,23 +287,23 @@ Public Class newPageDlg
     Private Sub newPageDlg_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Left Then
             If HeightTextBox.Focused Then
-                Dim dValue As Double = Convert.ToSingle(NumericUpDown2.Minimum) / m_textConv
+                Dim dValue As Double = Convert.ToSingle(HeightUpDown.Minimum) / m_textConv
                 If HeightTextBox.Text.Length > 0 Then
                     dValue = HeightTextBox.Text
                 End If
-                If dValue > Convert.ToSingle(NumericUpDown2.Minimum) / m_textConv Then
-                    dValue -= Convert.ToSingle(NumericUpDown2.Increment) / m_textConv
+                If dValue > Convert.ToSingle(HeightUpDown.Minimum) / m_textConv Then
+                    dValue -= Convert.ToSingle(HeightUpDown.Increment) / m_textConv
                     HeightTextBox.Text = dValue
                     HeightTextBox.SelectionStart = 0
                     HeightTextBox.SelectAll()
                 End If
             ElseIf WidthTextBox.Focused Then
-                Dim dValue As Double = Convert.ToSingle(NumericUpDown1.Minimum) / m_textConv
+                Dim dValue As Double = Convert.ToSingle(WidthUpDown.Minimum) / m_textConv
                 If WidthTextBox.Text.Length > 0 Then
                     dValue = WidthTextBox.Text
                 End If
-                If dValue > Convert.ToSingle(NumericUpDown1.Minimum) / m_textConv Then
-                    dValue -= Convert.ToSingle(NumericUpDown1.Increment) / m_textConv
+                If dValue > Convert.ToSingle(WidthUpDown.Minimum) / m_textConv Then
+                    dValue -= Convert.ToSingle(WidthUpDown.Increment) / m_textConv
                     WidthTextBox.Text = dValue
                     WidthTextBox.SelectionStart = 0
                     WidthTextBox.SelectAll()
@@ -312,23 +312,23 @@ Public Class newPageDlg
         End If
         If e.KeyCode = System.Windows.Forms.Keys.Right Then
             If HeightTextBox.Focused Then
-                Dim dValue As Double = Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv
+                Dim dValue As Double = Convert.ToSingle(HeightUpDown.Maximum) / m_textConv
                 If HeightTextBox.Text.Length > 0 Then
                     dValue = HeightTextBox.Text
                 End If
-                If dValue < Convert.ToSingle(NumericUpDown2.Maximum) / m_textConv Then
-                    dValue += Convert.ToSingle(NumericUpDown2.Increment) / m_textConv
+                If dValue < Convert.ToSingle(HeightUpDown.Maximum) / m_textConv Then
+                    dValue += Convert.ToSingle(HeightUpDown.Increment) / m_textConv
                     HeightTextBox.Text = dValue
                     HeightTextBox.SelectionStart = 0
                     HeightTextBox.SelectAll()
                 End If
             ElseIf WidthTextBox.Focused Then
-                Dim dValue As Double = Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv
+                Dim dValue As Double = Convert.ToSingle(WidthUpDown.Maximum) / m_textConv
                 If WidthTextBox.Text.Length > 0 Then
                     dValue = WidthTextBox.Text
                 End If
-                If dValue < Convert.ToSingle(NumericUpDown1.Maximum) / m_textConv Then
-                    dValue += Convert.ToSingle(NumericUpDown1.Increment) / m_textConv
+                If dValue < Convert.ToSingle(WidthUpDown.Maximum) / m_textConv Then
+                    dValue += Convert.ToSingle(WidthUpDown.Increment) / m_textConv
                     WidthTextBox.Text = dValue
                     WidthTextBox.SelectionStart = 0
                     WidthTextBox.SelectAll()
@@ -340,12 +340,12 @@ Public Class newPageDlg
     ''' <summary>
     ''' Keeps the box in display units. For example, 17 / 2 = 8.5 in.
     ''' </summary>
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
-        WidthTextBox.Text = Convert.ToSingle(NumericUpDown1.Value) * (1 / m_textConv)
+    Private Sub WidthUpDown_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles WidthUpDown.ValueChanged
+        WidthTextBox.Text = Convert.ToSingle(WidthUpDown.Value) * (1 / m_textConv)
     End Sub
 
-    Private Sub NumericUpDown2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown2.ValueChanged
-        HeightTextBox.Text = Convert.ToSingle(NumericUpDown2.Value) * (1 / m_textConv)
+    Private Sub HeightUpDown_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles HeightUpDown.ValueChanged
+        HeightTextBox.Text = Convert.ToSingle(HeightUpDown.Value) * (1 / m_textConv)
     End Sub
 
 End Class

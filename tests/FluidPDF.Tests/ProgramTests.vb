@@ -78,7 +78,7 @@ Public Class ProgramTests
                    Using answers As New Answers
                        Dim m As Main = StartMain(answers)
                        Assert.EndsWith("|You have 0 documents left in demonstration mode.", answers.Seen(1))
-                       Assert.False(m.MenuItemAdd.Enabled Or m.MenuItemEdit.Enabled Or m.MenuItem1.Enabled Or m.MenuItem2.Enabled)
+                       Assert.False(m.MenuItemFile.Enabled Or m.MenuItemEdit.Enabled Or m.MenuItemPage.Enabled Or m.MenuItemInsert.Enabled)
                        Assert.Equal(10S, Conf().trialDocs)
                    End Using
                End Sub)

@@ -29,7 +29,7 @@ Public Class RuleTests
                    d.PageSizeDropdown.SelectedItem = "Ledger"
                    Assert.Equal({"11", "17"}, {d.WidthTextBox.Text, d.HeightTextBox.Text})
                    d.PageSizeDropdown.SelectedItem = "Custom"
-                   Assert.True(d.NumericUpDown1.Enabled)
+                   Assert.True(d.WidthUpDown.Enabled)
                    d.WidthTextBox.Text = "6x0"
                    Assert.Equal("50", d.WidthTextBox.Text)
                    d.HeightTextBox.Text = "0.2"
@@ -38,7 +38,7 @@ Public Class RuleTests
                    d.HeightTextBox.Text = ""
                    Assert.False(d.MenuItemDone.Enabled)
                    d.setUseMetricUnits(True)
-                   Assert.Equal({"A4", "mm", "210", "297"}, {d.PageSizeDropdown.Text, d.LabelUnits1.Text, d.WidthTextBox.Text, d.HeightTextBox.Text})
+                   Assert.Equal({"A4", "mm", "210", "297"}, {d.PageSizeDropdown.Text, d.WidthUnitsLabel.Text, d.WidthTextBox.Text, d.HeightTextBox.Text})
                    Press(d, "Done")
                    Assert.Equal(210 / 25.4, d.PageWidth, 3)
                    Assert.Equal(297 / 25.4, d.PageHeight, 3)
