@@ -95,7 +95,7 @@ Public Class PDFAttachmentLayer
     ''' <summary>
     ''' prepare to save the layer to the pdf
     ''' </summary>
-    Public Overloads Overrides Sub Save(ByRef page As Object)
+    Public Overrides Sub Save(ByRef page As Object)
         MyBase.Save(page)
         Dim pdf As IPDFPage = CType(page, IPDFPage)
         ' Pixels become points via 72 / m_dpi, and the icon centre is passed. X 4 with width

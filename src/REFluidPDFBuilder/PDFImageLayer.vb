@@ -32,7 +32,7 @@ Public Class PDFImageLayer
         Return MyBase.Draw(canvas)
 
     End Function
-    Protected Overloads Overrides Sub LoadScaledImage()
+    Protected Overrides Sub LoadScaledImage()
         'IF DIR ARE FALSE THEN USER NEEDS TO SCALE THE IMAGE, DRAWING WILL CHANGE
         GC.Collect()
         GC.WaitForPendingFinalizers()
@@ -74,7 +74,7 @@ Public Class PDFImageLayer
     ''' Deltas are added in pixels and each side is clamped to at least 2; width 10 with x = -15
     ''' becomes 2. Clearing the image makes the next Draw reload it.
     ''' </summary>
-    Public Overloads Sub ScaleLayer(ByVal x As Single, ByVal y As Single)
+    Public Sub ScaleLayer(ByVal x As Single, ByVal y As Single)
         Me.m_Width += x
         Me.m_Height += y
         If Me.m_Width < 2 Then
@@ -87,7 +87,7 @@ Public Class PDFImageLayer
         Me.m_dirty = True
     End Sub
 
-    Public Overloads Overrides Sub Save(ByRef page As Object)
+    Public Overrides Sub Save(ByRef page As Object)
         MyBase.Save(page)
         Dim pdf As IPDFPage = CType(page, IPDFPage)
         ' Pixels become points via 72 / m_dpi; at 144 dpi, X 100 becomes 50. The source file
@@ -95,7 +95,7 @@ Public Class PDFImageLayer
         pdf.AddImage(Me.m_sourceContent, CInt(Me.m_X * (72 / Me.m_dpi)), CInt(Me.m_Y * (72 / Me.m_dpi)), CInt(Me.m_Width * (72 / Me.m_dpi)), CInt(Me.m_Height * (72 / Me.m_dpi)), Me.m_rotation, Me.m_saveDpi)
     End Sub
 
-    Public Overloads Overrides Sub PostSave()
+    Public Overrides Sub PostSave()
         MyBase.PostSave()
     End Sub
 

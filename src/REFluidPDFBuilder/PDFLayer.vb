@@ -18,7 +18,7 @@ Public MustInherit Class PDFLayer
     Protected Friend m_scaledImage As Bitmap = Nothing
     Protected m_dirty As Boolean = True 'mark as dirty when the layers data changes like rotate or scale, implementation class is expected to manage
     Protected m_layerType As PDFPage.LayerType
-    Protected m_sourceContent As String = CStr(0)
+    Protected m_sourceContent As String = "0"
     ''' <summary>
     ''' Position in pixels from the page's bottom-left corner.
     ''' </summary>

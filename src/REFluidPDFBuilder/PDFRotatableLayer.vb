@@ -43,7 +43,7 @@ Public MustInherit Class PDFRotatableLayer
         Me.m_dirty = True
     End Sub
 
-    Public Overloads Overrides Function Draw(Optional ByVal canvas As Bitmap = Nothing) As Bitmap
+    Public Overrides Function Draw(Optional ByVal canvas As Bitmap = Nothing) As Bitmap
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
@@ -72,7 +72,7 @@ Public MustInherit Class PDFRotatableLayer
 
         Dim g As Graphics = Drawing.Graphics.FromImage(canvas)
         ' Color.Empty has ARGB 0, so 0 here means no invisible colour.
-        Dim iColor As Object = Me.m_invisibleColor.ToArgb
+        Dim iColor As Integer = Me.m_invisibleColor.ToArgb
 
         If (Me.m_rotation = 0) And (iColor = 0) Then 'no gdi
             ' m_Y is measured from the bottom: canvas height 800, image height 100 and m_Y 5
@@ -120,7 +120,7 @@ Public MustInherit Class PDFRotatableLayer
         End If
     End Function
     'return x points from layers bottom left corner
-    Public Overloads Overrides Function getBounds() As Point()
+    Public Overrides Function getBounds() As Point()
         ' Recomputed only while dirty; otherwise the cached array is returned, the same
         ' instance every time. Corners use Width - 1 and Height - 1 so they sit on the
         ' outermost pixels. Rotation 0, X 5, Y 5, canvas height 800 and size 100x50 give

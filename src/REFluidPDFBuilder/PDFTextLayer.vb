@@ -113,7 +113,7 @@ Public Class PDFTextLayer
     ''' <summary>
     ''' render the wrapped text on the invisible colour, at the height measured by Changed
     ''' </summary>
-    Protected Overloads Overrides Sub LoadScaledImage()
+    Protected Overrides Sub LoadScaledImage()
         Using font As Font = GetFont()
             Me.m_scaledImage = New Bitmap(CInt(Me.m_Width), CInt(Me.m_Height))
             Using g As Graphics = Graphics.FromImage(Me.m_scaledImage), brush As New SolidBrush(Me.m_color)
@@ -145,7 +145,7 @@ Public Class PDFTextLayer
         Return (CInt(a.R) - b.R) ^ 2 + (CInt(a.G) - b.G) ^ 2 + (CInt(a.B) - b.B) ^ 2
     End Function
 
-    Public Overloads Overrides Sub Save(ByRef page As Object)
+    Public Overrides Sub Save(ByRef page As Object)
         MyBase.Save(page)
         Dim pdf As IPDFPage = CType(page, IPDFPage)
         ' Pixels become points via 72 / m_dpi, as for images.
