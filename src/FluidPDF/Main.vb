@@ -409,7 +409,7 @@ Public Class Main
             ' Handle layout by corner index of getBounds: corner 2 scales, the middle of edge 1-2
             ' stretches Y, the middle of edge 2-3 stretches X. Only images get scale and stretch-Y
             ' handles; text gets stretch-X and rotate.
-            If m_currentLayer.GetLayerType = PDFPage.LayerType.image Then
+            If m_currentLayer.GetLayerType = PDFPage.LayerType.Image Then
                 Canvas.FillRectangle(New SolidBrush(Color.Red), m_currentLayer.getBounds()(2).X - 5, m_currentLayer.getBounds()(2).Y - 5, 10, 10)
 
                 pt.X = (m_currentLayer.getBounds()(2).X + m_currentLayer.getBounds()(3).X) / 2
@@ -422,7 +422,7 @@ Public Class Main
 
             End If
             'Draw rotation handle
-            If (m_currentLayer.GetLayerType = PDFPage.LayerType.text) Or (m_currentLayer.GetLayerType = PDFPage.LayerType.image) Then
+            If (m_currentLayer.GetLayerType = PDFPage.LayerType.Text) Or (m_currentLayer.GetLayerType = PDFPage.LayerType.Image) Then
                 pt.X = (m_currentLayer.getBounds()(2).X + m_currentLayer.getBounds()(3).X) / 2
                 pt.Y = (m_currentLayer.getBounds()(2).Y + m_currentLayer.getBounds()(3).Y) / 2
                 Canvas.FillRectangle(New SolidBrush(Color.Red), pt.X - 5, pt.Y - 5, 10, 10)
@@ -509,7 +509,7 @@ Public Class Main
             MenuItemSendBackward2.Enabled = False
         Else
             Select Case m_currentLayer.GetLayerType
-                Case PDFPage.LayerType.image
+                Case PDFPage.LayerType.Image
                     MenuItemProperties.Enabled = False
                     MenuItemProperties2.Enabled = False
 
@@ -517,7 +517,7 @@ Public Class Main
                     MenuItemBringForward2.Enabled = True
                     MenuItemBackward.Enabled = True
                     MenuItemSendBackward2.Enabled = True
-                Case PDFPage.LayerType.text
+                Case PDFPage.LayerType.Text
                     MenuItemProperties.Enabled = True
                     MenuItemProperties2.Enabled = True
 
@@ -800,7 +800,7 @@ Public Class Main
             ' Handles are tested before the layers, in the order scale, stretch Y, stretch X,
             ' rotate. A tap on a handle that overlaps the layer body therefore never becomes a
             ' move.
-            If m_currentLayer.GetLayerType = PDFPage.LayerType.image Then
+            If m_currentLayer.GetLayerType = PDFPage.LayerType.Image Then
                 Dim R As New Rectangle(m_currentLayer.getBounds()(2).X - 5, m_currentLayer.getBounds()(2).Y - 5, 10, 10)
                 If R.Contains(e.X, e.Y) Then
                     m_state.state = canvasState.Scale
@@ -819,7 +819,7 @@ Public Class Main
                     Return
                 End If
             End If
-            If (m_currentLayer.GetLayerType = PDFPage.LayerType.image) Or (m_currentLayer.GetLayerType = PDFPage.LayerType.text) Then
+            If (m_currentLayer.GetLayerType = PDFPage.LayerType.Image) Or (m_currentLayer.GetLayerType = PDFPage.LayerType.Text) Then
 
                 Dim pt As Point
                 pt.X = (m_currentLayer.getBounds()(2).X + m_currentLayer.getBounds()(3).X) / 2
@@ -866,7 +866,7 @@ Public Class Main
             Dim cosA As Double = 1
             ' Attachment layers are tested unrotated (cos 1, sin 0); only image and text layers
             ' carry a rotation.
-            If (curLayer.GetLayerType = PDFPage.LayerType.image) Or (curLayer.GetLayerType = PDFPage.LayerType.text) Then
+            If (curLayer.GetLayerType = PDFPage.LayerType.Image) Or (curLayer.GetLayerType = PDFPage.LayerType.Text) Then
                 Dim L As PDFRotatableLayer = curLayer
                 cosA = Math.Cos(-L.m_rotation * Math.PI / 180)
                 sinA = -Math.Sin(-L.m_rotation * Math.PI / 180)
@@ -952,7 +952,7 @@ Public Class Main
                     Dim R As PDFRotatableLayer = m_currentLayer
                     Dim cosA As Double = Math.Cos(-R.m_rotation * Math.PI / 180)
                     Dim sinA As Double = -Math.Sin(-R.m_rotation * Math.PI / 180)
-                    If m_currentLayer.GetLayerType = PDFPage.LayerType.image Then
+                    If m_currentLayer.GetLayerType = PDFPage.LayerType.Image Then
                         Dim I As PDFImageLayer = m_currentLayer
                         I.ScaleLayer(-I.m_Width, 0)
                         ' The first call takes the width down by its current value and the second
@@ -960,24 +960,22 @@ Public Class Main
                         ' Together they set the width to that distance rather than growing it on
                         ' each event.
                         I.ScaleLayer((cosA * (e.X - m_currentLayer.getBounds()(0).X) + sinA * (m_currentLayer.getBounds()(0).Y - e.Y)), 0)
-                    ElseIf m_currentLayer.GetLayerType = PDFPage.LayerType.text Then
+                    ElseIf m_currentLayer.GetLayerType = PDFPage.LayerType.Text Then
                         Dim I As PDFTextLayer = m_currentLayer
                         I.ChangeWidth((cosA * (e.X - m_currentLayer.getBounds()(0).X) + sinA * (m_currentLayer.getBounds()(0).Y - e.Y)))
                     End If
                     m_dirty = True
                 Case canvasState.StretchY
                     Dim I As PDFImageLayer = m_currentLayer
-                    Dim R As PDFRotatableLayer = m_currentLayer
-                    Dim cosA As Double = Math.Cos(-R.m_rotation * Math.PI / 180)
-                    Dim sinA As Double = -Math.Sin(-R.m_rotation * Math.PI / 180)
+                    Dim cosA As Double = Math.Cos(-I.m_rotation * Math.PI / 180)
+                    Dim sinA As Double = -Math.Sin(-I.m_rotation * Math.PI / 180)
                     I.ScaleLayer(0, -I.m_Height)
                     I.ScaleLayer(0, (-sinA * (e.X - m_currentLayer.getBounds()(0).X) + cosA * (m_currentLayer.getBounds()(0).Y - e.Y)))
                     m_dirty = True
                 Case canvasState.Scale
                     Dim I As PDFImageLayer = m_currentLayer
-                    Dim R As PDFRotatableLayer = m_currentLayer
-                    Dim cosA As Double = Math.Cos(-R.m_rotation * Math.PI / 180)
-                    Dim sinA As Double = -Math.Sin(-R.m_rotation * Math.PI / 180)
+                    Dim cosA As Double = Math.Cos(-I.m_rotation * Math.PI / 180)
+                    Dim sinA As Double = -Math.Sin(-I.m_rotation * Math.PI / 180)
                     Dim x As Single = (cosA * (e.X - m_currentLayer.getBounds()(0).X) + sinA * (m_currentLayer.getBounds()(0).Y - e.Y))
                     Dim y As Single = (-sinA * (e.X - m_currentLayer.getBounds()(0).X) + cosA * (m_currentLayer.getBounds()(0).Y - e.Y))
 
@@ -1051,7 +1049,7 @@ Public Class Main
             pictureDlg.Filter = "All Image Files|*.BMP;*.JPG;*.JPEG;*.GIF;*.PNG"
 
             If (pictureDlg.ShowDialog() = DialogResult.OK) Then
-                Dim imgHeight As Object
+                Dim imgHeight As Single
                 Dim ratio As Single
                 Dim su As New REFluidPDFLib.SystemUtility
                 ' The folder of the chosen picture is remembered and used next time only if it
@@ -1065,7 +1063,7 @@ Public Class Main
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
 
-                m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.image, pictureDlg.FileName)
+                m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.Image, pictureDlg.FileName)
                 Dim I As PDFImageLayer = m_currentLayer
                 I.ScaleLayer(m_options.initialImageWidth, imgHeight)
                 m_holdImage = m_currentLayer.Draw(PageCanvas.Image)
@@ -1117,7 +1115,7 @@ Public Class Main
 
             Dim textDialog As New TextDlg
             If textDialog.ShowDialog() = DialogResult.OK Then
-                m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.text, textDialog.TextString)
+                m_currentLayer = m_currentPage.AddLayer(PDFPage.LayerType.Text, textDialog.TextString)
                 Dim textLayer As PDFTextLayer = m_currentLayer
                 If Not m_PDFBuilder.getEmbedFonts Then
                     Dim textString As String = textLayer.GetText()
