@@ -8,7 +8,7 @@ Public Class Options
     Public encryptionKey As String = ""
     Public registrationKey As String = ""
     Public trialDocs As Short = 0
-    Public imageDpi As Short = "72"
+    Public imageDpi As Short = 72
     Public useMetricUnits As Boolean = False
     Private Const CONFFILENAME As String = "FluidPDF.conf"
 

@@ -4,7 +4,6 @@ Partial Public Class OptionsDlg
 
     Public Sub SetOptions(ByRef op As Options)
         m_options = op
-        Me.EncryptKeyTextBox.Text = m_options.encryptionKey
         Me.ImageWidthTextBox.Text = op.initialImageWidth
         Me.EncryptKeyTextBox.Text = op.encryptionKey
         Me.dpiComboBox.Text = op.imageDpi
@@ -16,8 +15,8 @@ Partial Public Class OptionsDlg
         m_options.initialImageWidth = Val(Me.ImageWidthTextBox.Text)
         m_options.imageDpi = Val(Me.dpiComboBox.Text)
         m_options.useMetricUnits = Me.MetricCheckBox.Checked
-        If m_options.initialImageWidth > 200 Then m_options.initialImageWidth = 200
-        If m_options.initialImageWidth < 1 Then m_options.initialImageWidth = 1
+        If m_options.initialImageWidth > ImageWidthTextBox.Maximum Then m_options.initialImageWidth = ImageWidthTextBox.Maximum
+        If m_options.initialImageWidth < ImageWidthTextBox.Minimum Then m_options.initialImageWidth = ImageWidthTextBox.Minimum
         If m_options.imageDpi > 300 Then m_options.imageDpi = 300
         If m_options.imageDpi < 72 Then m_options.imageDpi = 72
         If Me.SaveCheckBox.Checked Then
@@ -40,16 +39,16 @@ Partial Public Class OptionsDlg
         If e.KeyCode() = Windows.Forms.Keys.Left AndAlso ImageWidthTextBox.Focused Then
             Dim newVal As Short
             newVal = Val(ImageWidthTextBox.Text)
-            If newVal > 5 Then
-                newVal = newVal - 5
+            If newVal > ImageWidthTextBox.Increment Then
+                newVal = newVal - ImageWidthTextBox.Increment
                 ImageWidthTextBox.Text = newVal
             End If
         End If
         If e.KeyCode() = Windows.Forms.Keys.Right AndAlso ImageWidthTextBox.Focused Then
             Dim newVal As Short
             newVal = Val(ImageWidthTextBox.Text)
-            If newVal < 200 Then
-                newVal = newVal + 5
+            If newVal < ImageWidthTextBox.Maximum Then
+                newVal = newVal + ImageWidthTextBox.Increment
                 ImageWidthTextBox.Text = newVal
             End If
         End If

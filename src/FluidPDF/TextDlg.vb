@@ -33,13 +33,12 @@ Public Class TextDlg
 
     Private Sub MenuItemDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDone.Click
         TextString = TextTextBox.Text
-        ' Text is converted to Short here. The clamps below repeat the control's designer Minimum
-        ' of 2 and Maximum of 150, so change both places together.
+        ' Text is converted to Short here, then clamped to the control's Minimum and Maximum.
         TextFontSize = Val(SizeTextBox.Text)
         Bold = BoldCheckBox.Checked
         Italic = ItalicCheckBox.Checked
-        If TextFontSize > 150 Then TextFontSize = 150
-        If TextFontSize < 2 Then TextFontSize = 2
+        If TextFontSize > SizeTextBox.Maximum Then TextFontSize = SizeTextBox.Maximum
+        If TextFontSize < SizeTextBox.Minimum Then TextFontSize = SizeTextBox.Minimum
         ' Each Case string must match the designer item text exactly. Anything unmatched,
         ' including no selection, falls to Black.
         Select Case ColorComboBox.SelectedItem
@@ -70,7 +69,7 @@ Public Class TextDlg
         Me.Close()
     End Sub
 
-    Private Sub MenuItemCanel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemCancel.Click
+    Private Sub MenuItemCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemCancel.Click
         Me.DialogResult = DialogResult.Cancel
         Me.Close()
     End Sub

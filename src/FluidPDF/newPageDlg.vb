@@ -46,10 +46,10 @@ Public Class newPageDlg
             ' Ranges and m_textConv must be set before SelectedIndex. Selecting fires UpdateForm,
             ' which assigns spinner values, and a value outside Minimum..Maximum throws.
             WidthUpDown.Minimum = 1
-            WidthUpDown.Maximum = 12 * 100
+            WidthUpDown.Maximum = 1200
             WidthUpDown.Increment = 1
             HeightUpDown.Minimum = 1
-            HeightUpDown.Maximum = 12 * 100
+            HeightUpDown.Maximum = 1200
             HeightUpDown.Increment = 1
             m_textConv = 1
             ' Index 2 selects A4 and fills the boxes through the selection handler.
@@ -62,10 +62,10 @@ Public Class newPageDlg
             HeightUnitsLabel.Text = "in"
             WidthUpDown.Minimum = 1
             ' 100 half-inch steps gives a 50 in limit.
-            WidthUpDown.Maximum = 1200 / 12
+            WidthUpDown.Maximum = 100
             WidthUpDown.Increment = 1
             HeightUpDown.Minimum = 1
-            HeightUpDown.Maximum = 1200 / 12
+            HeightUpDown.Maximum = 100
             HeightUpDown.Increment = 1
             m_textConv = 2
             PageSizeDropdown.SelectedIndex = 0
